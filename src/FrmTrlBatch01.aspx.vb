@@ -26,7 +26,7 @@ Partial Public Class FrmTrlBatch01
             If Val(r("年度") & "") > 0 AndAlso Val(r("月份") & "") <> 0 Then
                 r("年度月份") = MyExtensionsTools.ExtenNum.ToMyInteger(r("年度").ToString) & "年" & MyExtensionsTools.ExtenNum.ToMyInteger(r("月份").ToString) & "月"
             End If
-            strTotalWage = r("金額")
+            strTotalWage = Val(strTotalWage) + Val(r("金額") & "")
         Next
 
         drNew = dt.NewRow
