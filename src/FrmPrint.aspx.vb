@@ -17,8 +17,10 @@ Public Class FrmPrint
         dt = MyDBTools.DBOLETool.GetDBTable(sql, cnO)
 
         cnNW = MyDBTools.DBSQLTool.NewCn(Nothing)
-        cnNW.Open()
-        MyDBTools.DBSqlBulkCopy.InsertData(dt, "ZMyTempTable", cnNW)
+        Using cnNW
+            cnNW.Open()
+            MyDBTools.DBSqlBulkCopy.InsertData(dt, "ZMyTempTable", cnNW)
+        End Using
         WebMsgBox.Show("OK")
     End Sub
 

@@ -20,7 +20,7 @@ Public Class FrmPrintMenu
         If intCsmYear = 0 Then intCsmYear = SessionManager.Default_Year
 
         If Not IsPostBack Then
-            LBCsmBatchNo.Text = strCsmBatchNo
+            LBCsmBatchNo.Text = Server.HtmlEncode(strCsmBatchNo)
             BindReportNameList()
         End If
     End Sub

@@ -17,6 +17,9 @@ Public Class FrmTrlBatch02
         intCsmNo = CInt(Val(Request.QueryString("csmNo") & ""))
         intCsmYear = CInt(Val(Request.QueryString("csmYear") & ""))
         strRptFlag = Request.QueryString("rptflag")
+        If Not String.IsNullOrEmpty(strRptFlag) Then
+            strRptFlag = System.IO.Path.GetFileName(strRptFlag)
+        End If
         Dim dt As DataTable = ReportFun.GetActPayeeSubjectListDT(intCsmYear, intCsmNo)
         ShowExcelObj.ShowExcel(dt, strRptFlag, Nothing, True, Nothing, True, Nothing, 1, 0, "1", Nothing, Nothing)
 

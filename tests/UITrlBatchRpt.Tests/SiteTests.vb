@@ -18,6 +18,7 @@ Public Class SiteTests
             Assert.Contains("value=""Bat01.xls"" /><label for=""RBRptList_0"">受款人清冊</label>", html)
             Assert.Contains("value=""Bat02.xls"" /><label for=""RBRptList_1"">科目金額表</label>", html)
             Assert.DoesNotContain("LBMsg", html)
+            Assert.Contains("<span id=""LBCsmBatchNo"">R&amp;D-1</span>", wc.DownloadString("FrmPrintMenu.aspx?csmBatchNo=R%26D-1&csmYear=115&csmNo=1"))
             Assert.Contains("value=""Bat02.xls"" checked=""checked"" />", wc.DownloadString("FrmPrintMenu.aspx?csmYear=115&csmNo=2"))
             Assert.Contains("<span id=""LBMsg"">(查無資料。)</span>", wc.DownloadString("FrmPrintMenu.aspx?csmYear=115&csmNo=3"))
         End Using
@@ -56,6 +57,8 @@ Public Class SiteTests
             Dim xls = wc.DownloadString("FrmTrlBatch02.aspx?csmYear=115&csmNo=2&rptflag=Bat02.xls")
             Assert.Equal("attachment; filename=Bat02.xls", wc.ResponseHeaders("Content-Disposition"))
             Assert.Contains("<tr><th>科目</th><th>金額</th></tr><tr><td>出席費</td><td>2000</td></tr><tr><td>審查費</td><td>5000</td></tr></table>", xls)
+            wc.DownloadString("FrmTrlBatch02.aspx?csmYear=115&csmNo=2&rptflag=reports/Bat02.xls")
+            Assert.Equal("attachment; filename=Bat02.xls", wc.ResponseHeaders("Content-Disposition"))
         End Using
     End Sub
 End Class
