@@ -49,7 +49,6 @@ Public Class FrmPrintMenu
 
     Protected Sub BtnPrint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnPrint.Click
         Dim strQ As String = "csmYear=" & intCsmYear & "&csmNo=" & intCsmNo
-        Dim strRptFileName As String = ""
         Dim strRptFlag As String
 
         For i As Integer = 0 To RBRptList.Items.Count - 1
