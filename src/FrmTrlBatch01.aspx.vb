@@ -40,31 +40,30 @@ Partial Public Class FrmTrlBatch01
 
     Shared Function WNumToCNum(ByVal parNum As Integer) As String
         Dim rNum As String
-        Dim o_Sti As String() = {"○", "一", "二", "三", "四", "五", "六", "七", "八", "九"}
-        Dim intSET, intSET_1, intSET_2, intSET_3, intTen As Integer
+        Dim strDigits As String() = {"○", "一", "二", "三", "四", "五", "六", "七", "八", "九"}
+        Dim intHundred, intBelowHundred, intTen, intOne As Integer
 
-        intSET = parNum
         rNum = ""
-        intSET_2 = intSET \ 100
-        intSET_1 = intSET - (100 * intSET_2)
-        intTen = intSET_1 \ 10
-        intSET_3 = intSET_1 - (10 * intTen)
+        intHundred = parNum \ 100
+        intBelowHundred = parNum - (100 * intHundred)
+        intTen = intBelowHundred \ 10
+        intOne = intBelowHundred - (10 * intTen)
 
-        If intSET_2 > 0 Then
-            rNum = o_Sti(intSET_2) & "百"
+        If intHundred > 0 Then
+            rNum = strDigits(intHundred) & "百"
         End If
 
         If intTen = 0 Then
-            If intSET_2 <> 0 AndAlso intSET_3 <> 0 Then
-                rNum = rNum & o_Sti(intTen) & o_Sti(intSET_3)
-            ElseIf intSET_2 = 0 AndAlso intSET_3 <> 0 Then
-                rNum += o_Sti(intSET_3)
+            If intHundred <> 0 AndAlso intOne <> 0 Then
+                rNum = rNum & strDigits(intTen) & strDigits(intOne)
+            ElseIf intHundred = 0 AndAlso intOne <> 0 Then
+                rNum += strDigits(intOne)
             End If
         Else
-            If intSET_3 <> 0 Then
-                rNum = rNum & o_Sti(intTen) & "十" & o_Sti(intSET_3)
+            If intOne <> 0 Then
+                rNum = rNum & strDigits(intTen) & "十" & strDigits(intOne)
             Else
-                rNum = rNum & o_Sti(intTen) & "十"
+                rNum = rNum & strDigits(intTen) & "十"
             End If
         End If
 
